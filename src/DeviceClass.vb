@@ -159,9 +159,9 @@ Public Class DeviceClass
                 senderForm.Tag = ""
                 My.Forms.DeviceSelectForm.Close()
                 For Each a As device In deviceList
-                    My.Forms.DeviceSelectForm.DataGridView1.Rows.Add()
-                    My.Forms.DeviceSelectForm.DataGridView1(0, My.Forms.DeviceSelectForm.DataGridView1.Rows.Count - 1).ToolTipText = a.Serial
-                    My.Forms.DeviceSelectForm.DataGridView1(0, My.Forms.DeviceSelectForm.DataGridView1.Rows.Count - 1).Value = a.Serial
+                    My.Forms.DeviceSelectForm.DGV1.Rows.Add()
+                    My.Forms.DeviceSelectForm.DGV1(0, My.Forms.DeviceSelectForm.DGV1.Rows.Count - 1).ToolTipText = a.Serial
+                    My.Forms.DeviceSelectForm.DGV1(0, My.Forms.DeviceSelectForm.DGV1.Rows.Count - 1).Value = a.Serial
                 Next
                 My.Forms.DeviceSelectForm.senderForm = senderForm
                 My.Forms.DeviceSelectForm.ShowDialog()

@@ -406,13 +406,13 @@ Public Class ExploreReceiveForm
                 filesCount += sizeOfElement(ChoosedList.Items(i).ToString().Replace("|", ""))
 
                 ' add Data
-                TransferForm.FileList.Rows.Add()
-                TransferForm.FileList(0, TransferForm.FileList.Rows.Count - 1).Value = ChoosedList.Items(i).ToString().Replace("|", "")
+                TransferForm.DGV1.Rows.Add()
+                TransferForm.DGV1(0, TransferForm.DGV1.Rows.Count - 1).Value = ChoosedList.Items(i).ToString().Replace("|", "")
                 ' Value holds the device path and ToolTipText holds the local destination path.
-                TransferForm.FileList(0, TransferForm.FileList.Rows.Count - 1).ToolTipText = folderDest & Mid(ChoosedList.Items(i).ToString(), InStr(ChoosedList.Items(i).ToString(), "|") + 1)
+                TransferForm.DGV1(0, TransferForm.DGV1.Rows.Count - 1).ToolTipText = folderDest & Mid(ChoosedList.Items(i).ToString(), InStr(ChoosedList.Items(i).ToString(), "|") + 1)
             Next
 
-            TransferForm.FilesBar.Maximum = filesCount
+            TransferForm.ProgressBar2.Maximum = filesCount
 
             TransferForm.filesCount = ChoosedList.Items.Count
             TransferForm.deviceSerial = deviceSerial

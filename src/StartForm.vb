@@ -46,7 +46,7 @@ Public Class StartForm
         End Try
         ' The bridge server is stopped when the setting asks for it or when a transfer was
         ' cancelled.
-        If My.Settings.killADB Or TransferForm.Cancel.Tag = "Cancel" Then
+        If My.Settings.killADB Or TransferForm.cancelBTN.Tag = "Cancel" Then
             DeviceClass.KillServer()
         End If
     End Sub
@@ -92,6 +92,7 @@ Public Class StartForm
             End If
         End If
         SetADB()
+        DeviceClass.adbPath = My.Settings.adbPath
         If My.Application.CommandLineArgs.Count > 0 Then
             If My.Application.CommandLineArgs(0) = "Pull" Then
                 fnc_fmd_pull()
@@ -162,9 +163,9 @@ Public Class StartForm
                     ' Closing first makes the grid start empty before the rows are added.
                     DeviceSelectForm.Close()
                     For Each devi In device
-                        DeviceSelectForm.plDevice().Rows.Add()
-                        DeviceSelectForm.plDevice()(0, DeviceSelectForm.plDevice().Rows.Count - 1).ToolTipText = devi.Serial
-                        DeviceSelectForm.plDevice()(0, DeviceSelectForm.plDevice().Rows.Count - 1).Value = devi.Serial
+                        DeviceSelectForm.DGV1.Rows.Add()
+                        DeviceSelectForm.DGV1(0, DeviceSelectForm.DGV1.Rows.Count - 1).ToolTipText = devi.Serial
+                        DeviceSelectForm.DGV1(0, DeviceSelectForm.DGV1.Rows.Count - 1).Value = devi.Serial
                     Next
                     DeviceSelectForm.senderForm = Me
                     DeviceSelectForm.ShowDialog()
