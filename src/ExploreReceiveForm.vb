@@ -204,8 +204,8 @@ Public Class ExploreReceiveForm
                     GoTo 1
                 ElseIf (Not s.StartsWith(Mid(My.Settings.adbPath, 1, My.Settings.adbPath.Length - 1)) And s.EndsWith("/")) Then
                     FolderList.Items.Add(Mid(s, 1, s.Length - 1))
-                ElseIf (Not s.StartsWith(Mid(My.Settings.adbPath, 1, My.Settings.adbPath.Length - 1)) And s.StartsWith("- ")) Then
-                    FileList.Items.Add(Mid(s, 3))
+                ElseIf (Not s.StartsWith(Mid(My.Settings.adbPath, 1, My.Settings.adbPath.Length - 1)) And s <> "") Then
+                    FileList.Items.Add(s)
                 End If
             End While
             cmdp.WaitForExit()

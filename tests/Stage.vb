@@ -41,6 +41,13 @@ Module Stage
         Assert.True(done(), "the job did not end in time")
     End Sub
 
+    ' Runs a form's own private handler or step, as its control's event would.
+    Function Run(target As Object, name As String, ParamArray args() As Object) As Object
+        Dim method = target.GetType().GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        If args.Length = 0 And method.GetParameters().Length = 2 Then args = {Nothing, EventArgs.Empty}
+        Return method.Invoke(target, args)
+    End Function
+
     ' Acts on the first open form of type T once it shows, as a user answering a modal dialog.
     Sub WhenShown(Of T As Form)(act As Action(Of T))
         Dim timer As New Timer With {.Interval = 100}
