@@ -409,6 +409,8 @@ ExtensionFound:
         ' skipBTN.Tag carries a skipped or abandoned file over from the worker. Its name is listed
         ' once, and the overall bar gets the file's unsent bytes so it can still fill: 300 of 1000
         ' sent adds 700.
+        ' A skip pressed while a poll was already running is handled by the next poll.
+        Dim skipped As Boolean = skipBTN.Tag <> ""
         If Not skipBTN.Tag = "" Then
             If ignoredOut.Text.Contains(skipBTN.Tag) = False Then
                 ignoredOut.Text += skipBTN.Tag & vbNewLine
@@ -420,7 +422,7 @@ ExtensionFound:
             End If
             skipBTN.Tag = ""
         End If
-        If ProgressBar1.Value >= ProgressBar1.Maximum Or stopUserPush Then
+        If ProgressBar1.Value >= ProgressBar1.Maximum Or skipped Then
             SendTimer.Enabled = False
             ' Kill throws once adb has already exited, which is the normal case after a full copy.
             Try
@@ -705,6 +707,8 @@ ExtensionFound:
     End Sub
 
     Private Sub ReceiveWorker_RunWorkerCompleted(sender As System.Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles ReceiveWorker.RunWorkerCompleted
+        ' A skip pressed while a poll was already running is handled by the next poll.
+        Dim skipped As Boolean = skipBTN.Tag <> ""
         If Not skipBTN.Tag = "" Then
             If ignoredOut.Text.Contains(skipBTN.Tag) = False Then
                 ignoredOut.Text += skipBTN.Tag & vbNewLine
@@ -716,7 +720,7 @@ ExtensionFound:
             End If
             skipBTN.Tag = ""
         End If
-        If ProgressBar1.Value >= ProgressBar1.Maximum Or stopUserPush Then
+        If ProgressBar1.Value >= ProgressBar1.Maximum Or skipped Then
             ReceiveTimer.Enabled = False
             Try
                 mainP.Kill()
