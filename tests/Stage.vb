@@ -16,6 +16,9 @@ Module Stage
         Directory.CreateDirectory(Devices)
         Directory.CreateDirectory(UserFolder)
         Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        My.Forms.StartForm = Nothing
+        My.Forms.TransferForm = Nothing
+        My.Forms.SettingForm = Nothing
         My.Settings.Reset()
         My.Settings.adbPath = "/:\ProgramData\ZENMEVEL\FastPush\ADB\"
         DeviceClass.adbPath = My.Settings.adbPath
@@ -49,15 +52,19 @@ Module Stage
     End Function
 
     ' Acts on the first open form of type T once it shows, as a user answering a modal dialog.
-    Sub WhenShown(Of T As Form)(act As Action(Of T))
+    Sub WhenShown(Of T As Form)(act As Action(Of T), Optional which As Func(Of T, Boolean) = Nothing)
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
-                                   Dim shown As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                   Dim shown As T = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (which Is Nothing OrElse which(f)))
                                    If shown IsNot Nothing Then
                                        timer.Stop()
                                        act(shown)
                                    End If
                                End Sub
         timer.Start()
+    End Sub
+
+    Sub AnswerMessage(answer As DialogResult)
+        WhenShown(Of Form)(Sub(box) box.DialogResult = answer, Function(f) f.GetType().Name = "MessageBoxForm")
     End Sub
 End Module
