@@ -25,15 +25,14 @@ Module Stage
     End Sub
 
     ' A device folder with the given files (relative paths, each holding its own name).
-    Function Device(serial As String, ParamArray files() As String) As String
+    Sub Device(serial As String, ParamArray files() As String)
         Dim folder As String = Path.Combine(Devices, serial)
         Directory.CreateDirectory(folder)
         For Each file As String In files
             Directory.CreateDirectory(Path.GetDirectoryName(Path.Combine(folder, file)))
             IO.File.WriteAllText(Path.Combine(folder, file), file)
         Next
-        Return folder
-    End Function
+    End Sub
 
     Sub PumpUntil(done As Func(Of Boolean), Optional seconds As Integer = 30)
         Dim limit As Date = Now.AddSeconds(seconds)

@@ -103,7 +103,7 @@ Module Adb
                     Console.WriteLine("ls: " & target & ": No such file or directory")
                     Return 1
                 End If
-                List(device, target, flags, paths.Any())
+                List(device, target, flags)
             Case "mkdir"
                 If Directory.Exists(OnDevice(device, paths(0))) Or File.Exists(OnDevice(device, paths(0))) Then
                     Console.WriteLine("mkdir: '" & paths(0) & "': File exists") : Return 1
@@ -131,7 +131,7 @@ Module Adb
     ' ls prints a named file by itself; a folder's entries, sorted; with R, each subfolder after
     ' a "path:" header. Entries: "name/" for a folder with p, "d name" / "- name" with F, and
     ' with l the long form of old devices, where only files carry a size.
-    Sub List(device As String, target As String, flags As String, named As Boolean)
+    Sub List(device As String, target As String, flags As String)
         Dim full As String = OnDevice(device, target)
         If File.Exists(full) Then
             Console.WriteLine(Entry(full, If(flags.Contains("l") Or flags.Contains("F"), Path.GetFileName(full), target), flags))
@@ -145,7 +145,7 @@ Module Adb
         If flags.Contains("R") Then
             For Each subfolder As String In entries.Where(Function(e) Directory.Exists(e))
                 Console.WriteLine()
-                List(device, target & "/" & Path.GetFileName(subfolder), flags, True)
+                List(device, target & "/" & Path.GetFileName(subfolder), flags)
             Next
         End If
     End Sub
