@@ -68,8 +68,14 @@ Public Class StartForm
 
         If My.Computer.FileSystem.FileExists(userPath & "Setting.xml") Then
             Dim xmlDoc As New XmlDocument
-            xmlDoc.Load(userPath & "Setting.xml")
-            If xmlDoc.DocumentElement.Name = "Settings" Then
+            ' A file that does not parse, as after a save cut short, is passed over and every
+            ' setting keeps its current value.
+            Try
+                xmlDoc.Load(userPath & "Setting.xml")
+            Catch ex As XmlException
+
+            End Try
+            If xmlDoc.DocumentElement IsNot Nothing AndAlso xmlDoc.DocumentElement.Name = "Settings" Then
                 For Each prop As System.Configuration.SettingsPropertyValue In My.Settings.PropertyValues
                     Try
                         ' Indexing the first node by name gives its first child element with that
@@ -142,6 +148,7 @@ Public Class StartForm
         If Not device.Any Then
             MsgBox("Device not found")
             Me.Close()
+            Exit Sub
         Else
             If device.Count > 1 Then
                 Dim selectDev As New DeviceClass.device
@@ -172,6 +179,7 @@ Public Class StartForm
                     deviceSerial = Tag
                     If deviceSerial = "" Then
                         Close()
+                        Exit Sub
                     End If
                 End If
             Else

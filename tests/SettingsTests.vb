@@ -2,10 +2,13 @@ Public Class SettingsTests
     <Fact>
     Sub SettingXmlWrittenAtClosingIsReadBackAtTheNextStart()
         Prepare()
+        My.Settings.adbPath = ""
+        DeviceClass.adbPath = ""
         My.Settings.killADB = False
         My.Settings.autoConnect = True
         My.Settings.deviceIP = "127.0.0.1:5555"
         My.Forms.StartForm.Show()
+        Assert.Equal("/:\ProgramData\ZENMEVEL\FastPush\ADB\", DeviceClass.adbPath)
         My.Forms.StartForm.Close()
         Dim saved As New XmlDocument
         saved.Load(UserFolder & "Setting.xml")
@@ -18,6 +21,12 @@ Public Class SettingsTests
         My.Forms.StartForm.Show()
         Assert.False(My.Settings.killADB)
         Assert.False(My.Settings.autoConnect)
+        Assert.Equal("127.0.0.1:5555", My.Settings.deviceIP)
+        My.Forms.SettingForm.Close()
+
+        IO.File.WriteAllText(UserFolder & "Setting.xml", "<Settings><killADB>")
+        My.Forms.StartForm.Show()
+        Assert.True(My.Forms.SettingForm.Visible)
         Assert.Equal("127.0.0.1:5555", My.Settings.deviceIP)
         My.Forms.SettingForm.Close()
     End Sub
