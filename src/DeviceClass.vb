@@ -22,6 +22,8 @@ Public Class DeviceClass
         p.Start()
         Dim sr As StreamReader = p.StandardOutput
         Dim sw As StreamWriter = p.StandardInput
+        ' Closing its input ends this first cmd, which nothing uses.
+        sw.Close()
         p.Close()
 
         p.Start()
@@ -69,6 +71,8 @@ Public Class DeviceClass
         p.Start()
         Dim sr As StreamReader = p.StandardOutput
         Dim sw As StreamWriter = p.StandardInput
+        ' Closing its input ends this first cmd, which nothing uses.
+        sw.Close()
         p.Close()
 
         p.Start()
@@ -108,6 +112,8 @@ Public Class DeviceClass
         p.Start()
         Dim sr As StreamReader = p.StandardOutput
         Dim sw As StreamWriter = p.StandardInput
+        ' Closing its input ends this first cmd, which nothing uses.
+        sw.Close()
         p.Close()
 
         p.Start()

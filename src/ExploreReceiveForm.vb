@@ -50,6 +50,8 @@ Public Class ExploreReceiveForm
         StreamOutput = cmdp.StandardOutput
         StreamInput = cmdp.StandardInput
         Do
+            ' Closing its input ends the shell started above, which nothing uses.
+            StreamInput.Close()
             cmdp.Close()
             cmdp.Start()
             StreamOutput = cmdp.StandardOutput
@@ -71,9 +73,9 @@ Public Class ExploreReceiveForm
                 ElseIf (Not s.StartsWith(My.Settings.adbPath) And s.EndsWith("/")) Then
                     FolderList.Items.Add(Mid(s, 1, s.Length - 1))
                 ElseIf s.EndsWith(".apk") Then
-                    ' The root listing keeps only .apk files, shown without the four-character
-                    ' extension.
-                    FileList.Items.Add(Mid(s, 1, s.Length - 4))
+                    ' The root listing keeps only .apk files, by the whole names that Add and Delete
+                    ' use as device paths.
+                    FileList.Items.Add(s)
                 End If
             End While
             If Not LsIsOk Then
@@ -107,8 +109,8 @@ Public Class ExploreReceiveForm
                     ElseIf (Not s.StartsWith(My.Settings.adbPath) And s.StartsWith("ld ")) Then
                         FolderList.Items.Add(Mid(s, 4))
                     ElseIf s.StartsWith("- ") And s.EndsWith(".apk") Then
-                        ' Example: "- app.apk" is cut to "- app" and then to "app".
-                        FileList.Items.Add(Mid(Mid(s, 1, s.Length - 4), 3))
+                        ' Example: "- app.apk" gives "app.apk".
+                        FileList.Items.Add(Mid(s, 3))
                     End If
                 End While
                 cmdp.WaitForExit()
@@ -139,7 +141,7 @@ Public Class ExploreReceiveForm
         If (FolderList.Tag <> "Refresh") Then
             cpath &= FolderList.SelectedItem.ToString() & "/"
 
-            If (FolderList.SelectedItem.ToString() = "...") Then
+            If (FolderList.SelectedItem = "...") Then
                 ' Example: "sdcard/Download/.../" splits into 4 parts. The loop keeps parts 0 to
                 ' 0, giving "sdcard/". With only one level, the loop does not run and cpath
                 ' returns to the root.
@@ -179,6 +181,8 @@ Public Class ExploreReceiveForm
         If Not LsIsOk Then
 2:
             ' ls -p1
+            ' Closing its input ends the shell started above, which nothing uses.
+            StreamInput.Close()
             cmdp.Close()
             cmdp.Start()
             StreamOutput = cmdp.StandardOutput
@@ -212,6 +216,7 @@ Public Class ExploreReceiveForm
 1:
         Else
             ' ls -F
+            StreamInput.Close()
             cmdp.Close()
             cmdp.Start()
             StreamOutput = cmdp.StandardOutput
@@ -388,6 +393,8 @@ Public Class ExploreReceiveForm
     End Sub
 
     Private Sub StartBTN_Click(sender As Object, e As System.EventArgs) Handles StartBTN.Click
+        ' The bars count KiB, since an Integer holds no more than 2 GiB of bytes: each file is
+        ' rounded up, as TransferForm rounds it.
         Dim filesCount As Integer = 0
 
         Dim folderDestDlg As New FolderBrowserDialog
@@ -403,7 +410,7 @@ Public Class ExploreReceiveForm
                 ' Queue entries look like "sdcard/|Music/a.mp3". Removing "|" gives the device
                 ' path "sdcard/Music/a.mp3". The part after "|" is appended to the chosen folder,
                 ' for example "C:/Out/Music/a.mp3".
-                filesCount += sizeOfElement(ChoosedList.Items(i).ToString().Replace("|", ""))
+                filesCount += (sizeOfElement(ChoosedList.Items(i).ToString().Replace("|", "")) + 1023) \ 1024
 
                 ' add Data
                 TransferForm.DGV1.Rows.Add()
@@ -439,7 +446,7 @@ Public Class ExploreReceiveForm
         StreamInput.WriteLine("exit")
 
         Dim result As String = ""
-        Dim fileSize As Integer = 0
+        Dim fileSize As Long = 0
         While (StreamOutput.EndOfStream = False)
             result = StreamOutput.ReadLine()
             Dim compareStr As String = "sdcard_rw"
@@ -528,7 +535,7 @@ Public Class ExploreReceiveForm
         For c2 As Integer = 0 To l2.Count - 1
             ' "|" marks where the browsed folder ends. The part after it becomes the path relative
             ' to the local destination.
-            ChoosedList.Items.Add(l2.Item(c2).Replace(PathBox.Text, PathBox.Text & "|"))
+            ChoosedList.Items.Add(PathBox.Text & "|" & Mid(l2.Item(c2), PathBox.TextLength + 1))
         Next
 
     End Sub

@@ -70,7 +70,9 @@ Public Class ExploreSendForm
         While AttemptRead = False
 
             ' Close releases the previous cmd so the same Process object can start a fresh one
-            ' with the same StartInfo. Each listing needs its own cmd because "exit" ends it.
+            ' with the same StartInfo. Each listing needs its own cmd because "exit" ends it. The
+            ' first one, started above and not used, ends when its input closes.
+            fileWrite.Close()
             fileInfo.Close()
             fileInfo.Start()
             fileStream = fileInfo.StandardOutput
@@ -213,7 +215,7 @@ CheckAndroid42:
 
         ActualFolder = ActualFolder & FolderList.SelectedItem.ToString & "/"
 
-        If FolderList.SelectedItem.ToString = "..." Then
+        If FolderList.SelectedItem = "..." Then
             ' A "..." pick leaves the path ending in "parent/.../", so the last three split parts
             ' ("", "...", parent) are dropped. For example, "sdcard/DCIM/.../" splits into 4 parts
             ' and becomes "sdcard/". From "sdcard/" the loop never runs and the path becomes
@@ -245,7 +247,9 @@ CheckAndroid42:
         fileStream = fileInfo.StandardOutput
         fileWrite = fileInfo.StandardInput
 
+        ' Closing its input ends the cmd started above, which nothing uses.
         If isAndroid42 Then
+            fileWrite.Close()
             fileInfo.Close()
             fileInfo.Start()
             fileStream = fileInfo.StandardOutput
@@ -279,6 +283,7 @@ CheckAndroid42:
             fileInfo.WaitForExit()
 
         Else
+            fileWrite.Close()
             fileInfo.Close()
             fileInfo.Start()
             fileStream = fileInfo.StandardOutput

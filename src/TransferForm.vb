@@ -12,7 +12,7 @@ Public Class TransferForm
     Dim choosePath As String
 
     Dim sizeTotal As Integer
-    Dim _fileLenght As Integer
+    Dim _fileLenght As Long
     Dim errCount As Integer
     Public filesCount As Integer
     Public fileCurrent As Integer
@@ -132,9 +132,8 @@ Public Class TransferForm
                 Try
                     extensionsfile.Load(StartForm.userPath + "Extensions.xml")
                 Catch ex As Exception
-                    ' A file that fails to load ends the call with the row still queued and no
-                    ' transfer started.
-                    Exit Sub
+                    ' A file that fails to load matches no extension, so the folder is asked for.
+                    GoTo ExtensionNotFound
                 End Try
                 Dim f As Integer = -1
                 For Each x As XmlNode In extensionsfile.DocumentElement
@@ -152,6 +151,7 @@ Public Class TransferForm
                         Next
                     Next
                 Next
+ExtensionNotFound:
                 If choosePath = "Auto" Then
                     If choosenPath = "" Then
                         ChoosePathForm()
@@ -252,10 +252,10 @@ ExtensionFound:
         End If
 
         DGV1.Rows.RemoveAt(0)
-        ' Length is a Long, so storing it in an Integer throws OverflowException for files of 2
-        ' GiB or more. The polled sizes have the same limit.
+        ' The bars count KiB, since an Integer holds no more than 2 GiB of bytes. The whole file
+        ' rounds up.
         _fileLenght = My.Computer.FileSystem.GetFileInfo(slideFileName).Length
-        ProgressBar1.Maximum = _fileLenght
+        ProgressBar1.Maximum = (_fileLenght + 1023) \ 1024
         ProgressBar1.Minimum = 0
         ProgressBar1.Value = 0
         fileCurrent += 1
@@ -272,7 +272,7 @@ ExtensionFound:
         If Value1 >= ProgressBar1.Minimum And Value1 <= ProgressBar1.Maximum Then
             ProgressBar1.Value = Value1
         End If
-        If Value2 >= ProgressBar2.Minimum And Value2 <= ProgressBar2.Maximum Then
+        If ProgressBar2.Value + Value2 >= ProgressBar2.Minimum And ProgressBar2.Value + Value2 <= ProgressBar2.Maximum Then
             ProgressBar2.Value += Value2
         End If
     End Sub
@@ -354,7 +354,7 @@ ExtensionFound:
 
         'Capture operation result
         Dim strResult As String = ""
-        Dim size As Integer = 0
+        Dim size As Long = 0
 
         ' Only lines that carry the sdcard_rw group are counted, and with -R a folder's entries
         ' are summed. Example: in "sdcard_rw 1048576 x" the first digit is at index 10. Mid is
@@ -396,9 +396,11 @@ ExtensionFound:
         Else
             ' DoWork runs off the UI thread, so the bars are set through Invoke. The second value
             ' is the growth since the last poll and is added to the overall bar: readings of 400
-            ' then 1000 add 400 and then 600.
-            Invoke(upd_Progress, New Object() {size, size - sizeTotal})
-            sizeTotal = size
+            ' then 1000 add 400 and then 600. Bars count KiB: a partial copy rounds down and the
+            ' whole file up, to the file bar's Maximum.
+            Dim sizeKiB As Integer = If(size < _fileLenght, size \ 1024, (size + 1023) \ 1024)
+            Invoke(upd_Progress, New Object() {sizeKiB, sizeKiB - sizeTotal})
+            sizeTotal = sizeKiB
         End If
     End Sub
 
@@ -610,7 +612,7 @@ ExtensionFound:
 
         'Capture operation result
         Dim strResult As String = ""
-        Dim size As Integer = 0
+        Dim size As Long = 0
 
         While Not outputV.EndOfStream
             strResult = outputV.ReadLine
@@ -634,8 +636,9 @@ ExtensionFound:
         End While
         mainP.WaitForExit()
         ' When the listing gives no size, Maximum stays 0, so the first completed poll counts the
-        ' file as done and kills the pull.
-        ProgressBar1.Maximum = size
+        ' file as done and kills the pull. The bar counts KiB, as for a push.
+        _fileLenght = size
+        ProgressBar1.Maximum = (size + 1023) \ 1024
         ProgressBar1.Minimum = 0
         ProgressBar1.Value = 0
         fileCurrent += 1
@@ -673,6 +676,9 @@ ExtensionFound:
         'Setup reader and writer
         Dim MF_Searching As StreamReader = MF_Search_Engine.StandardOutput
         Dim SearchInput As StreamWriter = MF_Search_Engine.StandardInput
+        ' Nothing uses this shell: closing its input and output ends it.
+        SearchInput.Close()
+        MF_Searching.Close()
 
         If stopUserPush Then
             ReceiveTimer.Enabled = False
@@ -689,9 +695,12 @@ ExtensionFound:
             End If
         End If
 
-        Dim size As Integer = 0
-        ' Progress on a pull is the size of the local file adb is writing.
-        size = My.Computer.FileSystem.GetFileInfo(choosePath).Length
+        Dim size As Long = 0
+        ' Progress on a pull is the size of the local file adb is writing. While adb has made no
+        ' file, the size counts as 0.
+        If My.Computer.FileSystem.FileExists(choosePath) Then
+            size = My.Computer.FileSystem.GetFileInfo(choosePath).Length
+        End If
 
         If size = 0 Then
             If errCount = 5 Then
@@ -701,8 +710,9 @@ ExtensionFound:
             End If
             errCount += 1
         Else
-            Invoke(upd_Progress, New Object() {size, size - sizeTotal})
-            sizeTotal = size
+            Dim sizeKiB As Integer = If(size < _fileLenght, size \ 1024, (size + 1023) \ 1024)
+            Invoke(upd_Progress, New Object() {sizeKiB, sizeKiB - sizeTotal})
+            sizeTotal = sizeKiB
         End If
     End Sub
 

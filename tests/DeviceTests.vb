@@ -37,8 +37,16 @@ Public Class DeviceTests
         Assert.Equal({"127.0.0.1:5555", "Phone"}, shown)
         Assert.Equal("SER1", My.Forms.ExploreReceiveForm.deviceSerial)
         Assert.Equal({"sdcard"}, My.Forms.ExploreReceiveForm.FolderList.Items.Cast(Of String))
-        Assert.Equal({"app"}, My.Forms.ExploreReceiveForm.FileList.Items.Cast(Of String))
+        Assert.Equal({"app.apk"}, My.Forms.ExploreReceiveForm.FileList.Items.Cast(Of String))
         My.Forms.ExploreReceiveForm.Close()
+    End Sub
+
+    <Fact>
+    Sub PullWithoutADeviceSaysSoAndOpensNoBrowser()
+        Prepare()
+        AnswerMessage(DialogResult.OK)
+        Run(My.Forms.StartForm, "fnc_fmd_pull")
+        Assert.Empty(Application.OpenForms.OfType(Of ExploreReceiveForm))
     End Sub
 
     <Fact>

@@ -34,6 +34,26 @@ Module Stage
         Next
     End Sub
 
+    ' A file of the given size that holds no data on the disk.
+    Sub Sparse(file As String, size As Long)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Using stream As FileStream = IO.File.Create(file)
+            stream.SetLength(size)
+        End Using
+    End Sub
+
+    ' How many processes run the given program.
+    Function Running(program As String) As Integer
+        Dim count As Integer = 0
+        For Each folder As String In Directory.GetDirectories("/proc")
+            Try
+                If IO.File.ReadAllText(folder & "/cmdline").Contains(program) Then count += 1
+            Catch ex As Exception
+            End Try
+        Next
+        Return count
+    End Function
+
     Sub PumpUntil(done As Func(Of Boolean), Optional seconds As Integer = 30)
         Dim limit As Date = Now.AddSeconds(seconds)
         While Not done() And Now < limit

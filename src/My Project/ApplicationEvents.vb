@@ -13,7 +13,8 @@ Namespace My
                     TransferForm.DGV1(0, TransferForm.DGV1.Rows.Count - 1).Value = localFile
                     TransferForm.DGV1(0, TransferForm.DGV1.Rows.Count - 1).ToolTipText = argument.Substring(argument.IndexOf("|") + 1)
                     TransferForm.filesCount += 1
-                    TransferForm.ProgressBar2.Maximum += My.Computer.FileSystem.GetFileInfo(localFile).Length
+                    ' The bars count KiB, each file rounded up.
+                    TransferForm.ProgressBar2.Maximum += (My.Computer.FileSystem.GetFileInfo(localFile).Length + 1023) \ 1024
                 End If
             Next
             TransferForm.Show()
