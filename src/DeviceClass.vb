@@ -194,7 +194,6 @@ Public Class DeviceClass
             p.StartInfo.RedirectStandardOutput = True
             p.StartInfo.UseShellExecute = False
             p.Start()
-            Dim sr As StreamReader = p.StandardOutput
             Dim sw As StreamWriter = p.StandardInput
             Try
                 sw.WriteLine("adb kill-server")

@@ -1,33 +1,33 @@
 Public Class DeviceSelectForm
     Public senderForm As Form
 
-    Private Sub SelectDevice_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub DeviceSelectForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Me.Focus()
         Dim deviceList As New List(Of device)
 
         If Not IsNothing(My.Settings.deviceName) Then
-            Dim temp As String = My.Settings.deviceName
+            Dim savedNames As String = My.Settings.deviceName
             ' Saved names look like "serial\name" joined by "|"; "A1\Phone|B2\Tab" gives two
             ' entries, and parts without a backslash are skipped.
-            Dim devices As String() = temp.Split("|")
+            Dim devices As String() = savedNames.Split("|")
             If devices.Length >= 1 Then
                 For i = 0 To devices.Length - 1
                     If devices(i).Contains("\") Then
-                        Dim temp2 = devices(i).Split("\")
-                        Dim dum As New device
-                        dum.serial = temp2(0)
-                        dum.name = temp2(1)
-                        deviceList.Add(dum)
+                        Dim parts = devices(i).Split("\")
+                        Dim saved As New device
+                        saved.serial = parts(0)
+                        saved.name = parts(1)
+                        deviceList.Add(saved)
                     End If
                 Next
             End If
             For Each row As DataGridViewRow In DGV1.Rows
                 ' Rows are matched by tooltip, which holds the serial, so rows must already exist
                 ' when the form loads.
-                Dim u = From D As device In deviceList Where D.serial = row.Cells(0).ToolTipText Select D
-                If (u.Any) Then
+                Dim named = From D As device In deviceList Where D.serial = row.Cells(0).ToolTipText Select D
+                If (named.Any) Then
                     ' With duplicate serials the first saved name wins.
-                    row.Cells(0).Value = u.First.name
+                    row.Cells(0).Value = named.First.name
                 End If
             Next
         End If
@@ -53,12 +53,12 @@ Public Class DeviceSelectForm
     End Sub
 
     Private Sub DGV1_CellEndEdit(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DGV1.CellEndEdit
-        Dim temp As String = DGV1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString
+        Dim name As String = DGV1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString
         ' Separator characters are stripped so a name cannot break the saved format.
-        temp = temp.Replace("|", "")
-        temp = temp.Replace("\", "")
-        temp = temp.Replace("/", "")
-        DGV1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = temp
+        name = name.Replace("|", "")
+        name = name.Replace("\", "")
+        name = name.Replace("/", "")
+        DGV1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = name
 
     End Sub
 

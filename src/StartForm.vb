@@ -101,8 +101,8 @@ Public Class StartForm
         DeviceClass.adbPath = My.Settings.adbPath
         If My.Application.CommandLineArgs.Count > 0 Then
             If My.Application.CommandLineArgs(0) = "Pull" Then
-                fnc_fmd_pull()
-                Tag = ("Pull")
+                StartPull()
+                Tag = "Pull"
             ElseIf My.Application.CommandLineArgs(0).Contains("|") Then
                 ' An argument containing "|" starts a new instance of this program with that
                 ' argument in quotes.
@@ -137,10 +137,10 @@ Public Class StartForm
         My.Settings.adbPath = Mid(Environ("Windir"), 1, 2) & "\ProgramData\ZENMEVEL\FastPush\ADB\"
     End Sub
 
-    Private Sub fnc_fmd_pull()
+    Private Sub StartPull()
         Dim device As New List(Of DeviceClass.device)
         If My.Settings.autoConnect And Not My.Settings.deviceIP = "" Then
-            Dim connected As Boolean = DeviceClass.Connect(My.Settings.deviceIP)
+            DeviceClass.Connect(My.Settings.deviceIP)
         End If
         ' Waits one second so the device list is read after the connect attempt.
         Thread.Sleep(1000)

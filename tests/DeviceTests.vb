@@ -33,7 +33,7 @@ Public Class DeviceTests
                                            dialog.DGV1.Rows(1).Selected = True
                                            dialog.okBTN.PerformClick()
                                        End Sub)
-        Run(My.Forms.StartForm, "fnc_fmd_pull")
+        Run(My.Forms.StartForm, "StartPull")
         Assert.Equal({"127.0.0.1:5555", "Phone"}, shown)
         Assert.Equal("SER1", My.Forms.ExploreReceiveForm.deviceSerial)
         Assert.Equal({"sdcard"}, My.Forms.ExploreReceiveForm.FolderList.Items.Cast(Of String))
@@ -45,7 +45,7 @@ Public Class DeviceTests
     Sub PullWithoutADeviceSaysSoAndOpensNoBrowser()
         Prepare()
         AnswerMessage(DialogResult.OK)
-        Run(My.Forms.StartForm, "fnc_fmd_pull")
+        Run(My.Forms.StartForm, "StartPull")
         Assert.Empty(Application.OpenForms.OfType(Of ExploreReceiveForm))
     End Sub
 
