@@ -9,7 +9,7 @@ Public Class ExploreReceiveForm
     Private StreamOutput As StreamReader
     Private StreamInput As StreamWriter
     Private cmdp As New Process
-    Private LsIsOk As Boolean
+    Private isAndroid42 As Boolean
 
     ''' <summary>
     ''' StartBTN.Tag is set to "Done" only after the queue goes to TransferForm. An unset Tag equals
@@ -22,7 +22,7 @@ Public Class ExploreReceiveForm
     End Sub
     ''' <summary>
     ''' Probes which ls form the device accepts. ls -p1 marks folders with a trailing "/". If it
-    ''' answers "Unknown option", LsIsOk becomes True and ls -F is used instead.
+    ''' answers "Unknown option", isAndroid42 becomes True and ls -F is used instead.
     ''' </summary>
     Private Sub ExploreReceiveForm_Load(sender As Object, e As System.EventArgs) Handles Me.Load
         If IsNothing(Owner) = False Then
@@ -33,8 +33,7 @@ Public Class ExploreReceiveForm
         ' Stops the window from shrinking below its designed size.
         Me.MinimumSize = Me.Size
 
-        Dim noDirectAccess As Boolean = False
-        LsIsOk = False
+        isAndroid42 = False
 
         cmdp.StartInfo.CreateNoWindow = True
         cmdp.StartInfo.FileName = Environ("Windir") & "\System32\cmd.exe"
@@ -64,11 +63,10 @@ Public Class ExploreReceiveForm
             ' "exit" makes cmd end and close its output, so the EndOfStream loop can finish.
             StreamInput.WriteLine("exit")
 
-            Dim urlList As New List(Of String)()
             While (StreamOutput.EndOfStream = False)
                 Dim s As String = StreamOutput.ReadLine()
                 If s.StartsWith("ls: Unknown option ") Then
-                    LsIsOk = True
+                    isAndroid42 = True
                     Exit While
                 ElseIf (Not s.StartsWith(My.Settings.adbPath) And s.EndsWith("/")) Then
                     FolderList.Items.Add(Mid(s, 1, s.Length - 1))
@@ -78,12 +76,12 @@ Public Class ExploreReceiveForm
                     FileList.Items.Add(s)
                 End If
             End While
-            If Not LsIsOk Then
+            If Not isAndroid42 Then
                 cmdp.WaitForExit()
             End If
 
             ' ls -F
-            If LsIsOk Then
+            If isAndroid42 Then
                 cmdp.Close()
                 cmdp.Start()
                 StreamOutput = cmdp.StandardOutput
@@ -98,7 +96,7 @@ Public Class ExploreReceiveForm
                 While (StreamOutput.EndOfStream = False)
                     Dim s As String = StreamOutput.ReadLine()
                     If s.StartsWith("ls: Unknown option ") Then
-                        LsIsOk = False
+                        isAndroid42 = False
                         ' Continue Do repeats the -p1 probe, and Exit Do ends after a single pass
                         ' otherwise.
                         Continue Do
@@ -178,8 +176,8 @@ Public Class ExploreReceiveForm
         StreamOutput = cmdp.StandardOutput
         StreamInput = cmdp.StandardInput
 
-        If Not LsIsOk Then
-2:
+        If Not isAndroid42 Then
+ListWithLsP:
             ' ls -p1
             ' Closing its input ends the shell started above, which nothing uses.
             StreamInput.Close()
@@ -199,13 +197,12 @@ Public Class ExploreReceiveForm
             StreamInput.WriteLine(cmd)
             StreamInput.WriteLine("exit")
 
-            Dim urlList As New List(Of String)()
             While (StreamOutput.EndOfStream = False)
                 Dim s As String = StreamOutput.ReadLine()
                 If s.StartsWith("ls: Unknown option ") Then
-                    LsIsOk = True
+                    isAndroid42 = True
                     ' Flags the -F form for later listings and leaves the -p1 branch.
-                    GoTo 1
+                    GoTo LsPRefused
                 ElseIf (Not s.StartsWith(Mid(My.Settings.adbPath, 1, My.Settings.adbPath.Length - 1)) And s.EndsWith("/")) Then
                     FolderList.Items.Add(Mid(s, 1, s.Length - 1))
                 ElseIf (Not s.StartsWith(Mid(My.Settings.adbPath, 1, My.Settings.adbPath.Length - 1)) And s <> "") Then
@@ -213,7 +210,7 @@ Public Class ExploreReceiveForm
                 End If
             End While
             cmdp.WaitForExit()
-1:
+LsPRefused:
         Else
             ' ls -F
             StreamInput.Close()
@@ -232,13 +229,12 @@ Public Class ExploreReceiveForm
             StreamInput.WriteLine(cmd)
             StreamInput.WriteLine("exit")
 
-            Dim urlList As New List(Of String)()
             While (StreamOutput.EndOfStream = False)
                 Dim s As String = StreamOutput.ReadLine()
                 If s.StartsWith("ls: Unknown option ") Then
-                    LsIsOk = False
+                    isAndroid42 = False
                     ' Falls back to re-listing with -p1.
-                    GoTo 2
+                    GoTo ListWithLsP
                 ElseIf (Not s.StartsWith(Mid(My.Settings.adbPath, 1, My.Settings.adbPath.Length - 1)) And s.StartsWith("d ")) Then
                     FolderList.Items.Add(Mid(s, 3))
                 ElseIf (Not s.StartsWith(Mid(My.Settings.adbPath, 1, My.Settings.adbPath.Length - 1)) And s.StartsWith("ld ")) Then
@@ -435,13 +431,13 @@ Public Class ExploreReceiveForm
     ''' counted. Example: "-rw-rw---- root sdcard_rw 1024 ..." gives "sdcard_rw 1024 ...", and the
     ''' first digit is at index 10.
     ''' </summary>
-    Private Function sizeOfElement(e As String)
+    Private Function sizeOfElement(devicePath As String)
         cmdp.Close()
         cmdp.Start()
         StreamOutput = cmdp.StandardOutput
         StreamInput = cmdp.StandardInput
 
-        Dim cmd As String = "adb -s " & deviceSerial & " shell ls -l -R " & QuoteArg(e)
+        Dim cmd As String = "adb -s " & deviceSerial & " shell ls -l -R " & QuoteArg(devicePath)
         StreamInput.WriteLine(cmd)
         StreamInput.WriteLine("exit")
 
@@ -469,7 +465,7 @@ Public Class ExploreReceiveForm
                 result = Mid(result, 1, InStr(result, " "))
 
                 If IsNumeric(result) Then
-                    fileSize += CDbl(Trim(result))
+                    fileSize += Trim(result)
                 End If
             End If
         End While
@@ -480,12 +476,13 @@ Public Class ExploreReceiveForm
 
     ''' <summary>
     ''' Expands a device folder into its files. ls -R prints a "path:" header for each folder
-    ''' followed by its entries. l1 collects the headers and l2 collects header/entry pairs.
+    ''' followed by its entries. folders collects the headers and entries collects header/entry
+    ''' pairs.
     ''' </summary>
-    Private Sub AddToList(e As String)
+    Private Sub AddToList(devicePath As String)
 
-        Dim l1 As New List(Of String)
-        Dim l2 As New List(Of String)
+        Dim folders As New List(Of String)
+        Dim entries As New List(Of String)
 
         ' get structure of folder
         cmdp.Close()
@@ -493,7 +490,7 @@ Public Class ExploreReceiveForm
         StreamOutput = cmdp.StandardOutput
         StreamInput = cmdp.StandardInput
 
-        Dim cmd As String = "adb -s " & deviceSerial & " shell ls -R " & QuoteArg(e)
+        Dim cmd As String = "adb -s " & deviceSerial & " shell ls -R " & QuoteArg(devicePath)
         StreamInput.WriteLine(cmd)
         StreamInput.WriteLine("exit")
 
@@ -509,33 +506,34 @@ Public Class ExploreReceiveForm
             ElseIf result.EndsWith(":") Then
                 currentFolder = result.Replace(":", "")
                 currentFolder = currentFolder.Replace("//", "/")
-                l1.Add(currentFolder)
+                folders.Add(currentFolder)
             End If
 
-            ' The header line itself is not an entry. Example: "a/b:" then "c" adds "a/b/c" to l2.
+            ' The header line itself is not an entry. Example: "a/b:" then "c" adds "a/b/c" to
+            ' entries.
             If result <> currentFolder & ":" Then
                 If result <> "" And currentFolder <> "" Then
-                    l2.Add(currentFolder & "/" & result)
+                    entries.Add(currentFolder & "/" & result)
                 End If
             End If
         End While
         cmdp.WaitForExit()
 
         ' get files only
-        For c1 As Integer = 0 To l1.Count - 1
-            For c2 As Integer = 0 To l2.Count - 1
-                If l1.Item(c1) = l2.Item(c2) Then
-                    l2.RemoveAt(c2)
+        For c1 As Integer = 0 To folders.Count - 1
+            For c2 As Integer = 0 To entries.Count - 1
+                If folders.Item(c1) = entries.Item(c2) Then
+                    entries.RemoveAt(c2)
                     Exit For
                 End If
             Next
         Next
 
         ' load into list
-        For c2 As Integer = 0 To l2.Count - 1
+        For c2 As Integer = 0 To entries.Count - 1
             ' "|" marks where the browsed folder ends. The part after it becomes the path relative
             ' to the local destination.
-            ChoosedList.Items.Add(PathBox.Text & "|" & Mid(l2.Item(c2), PathBox.TextLength + 1))
+            ChoosedList.Items.Add(PathBox.Text & "|" & Mid(entries.Item(c2), PathBox.TextLength + 1))
         Next
 
     End Sub
@@ -553,7 +551,7 @@ Public Class ExploreReceiveForm
             StreamInput.WriteLine(cmd & QuoteArg(PathBox.Text & FolderList.SelectedItem))
             StreamInput.WriteLine("exit")
 
-            Dim result As String = StreamOutput.ReadToEnd()
+            StreamOutput.ReadToEnd()
             cmdp.WaitForExit()
         ElseIf ContextMenuStrip1.Tag = FileList.Name Then
 
@@ -564,7 +562,7 @@ Public Class ExploreReceiveForm
 
             StreamInput.WriteLine("exit")
 
-            Dim result As String = StreamOutput.ReadToEnd()
+            StreamOutput.ReadToEnd()
             cmdp.WaitForExit()
         End If
 
