@@ -29,9 +29,9 @@ Partial Class ExploreSendForm
         Me.FolderList = New System.Windows.Forms.ListBox()
         Me.PathBox = New System.Windows.Forms.TextBox()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.Button1 = New System.Windows.Forms.Button()
-        Me.recentFolderSelect = New System.Windows.Forms.Button()
         Me.RecentClearBTN = New System.Windows.Forms.Button()
+        Me.recentFolderSelect = New System.Windows.Forms.Button()
+        Me.BackBTN = New System.Windows.Forms.Button()
         Me.selectBTN = New System.Windows.Forms.Button()
         Me.TableLayoutPanel2.SuspendLayout()
         Me.TableLayoutPanel1.SuspendLayout()
@@ -115,9 +115,9 @@ Partial Class ExploreSendForm
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 17.44472!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 32.18673!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 15.625!))
-        Me.TableLayoutPanel1.Controls.Add(Me.Button1, 3, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.RecentClearBTN, 3, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.recentFolderSelect, 2, 0)
-        Me.TableLayoutPanel1.Controls.Add(Me.RecentClearBTN, 1, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.BackBTN, 1, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.selectBTN, 0, 0)
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(12, 314)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
@@ -126,18 +126,18 @@ Partial Class ExploreSendForm
         Me.TableLayoutPanel1.Size = New System.Drawing.Size(407, 31)
         Me.TableLayoutPanel1.TabIndex = 11
         '
-        'Button1
+        'RecentClearBTN
         '
-        Me.Button1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.RecentClearBTN.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.Button1.Location = New System.Drawing.Point(345, 3)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(59, 25)
-        Me.Button1.TabIndex = 13
-        Me.Button1.TabStop = False
-        Me.Button1.Text = "Clear"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.RecentClearBTN.Location = New System.Drawing.Point(345, 3)
+        Me.RecentClearBTN.Name = "RecentClearBTN"
+        Me.RecentClearBTN.Size = New System.Drawing.Size(59, 25)
+        Me.RecentClearBTN.TabIndex = 13
+        Me.RecentClearBTN.TabStop = False
+        Me.RecentClearBTN.Text = "Clear"
+        Me.RecentClearBTN.UseVisualStyleBackColor = True
         '
         'recentFolderSelect
         '
@@ -153,18 +153,18 @@ Partial Class ExploreSendForm
         Me.recentFolderSelect.Text = "Select"
         Me.recentFolderSelect.UseVisualStyleBackColor = True
         '
-        'RecentClearBTN
+        'BackBTN
         '
-        Me.RecentClearBTN.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.BackBTN.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.RecentClearBTN.Location = New System.Drawing.Point(143, 3)
-        Me.RecentClearBTN.Name = "RecentClearBTN"
-        Me.RecentClearBTN.Size = New System.Drawing.Size(65, 25)
-        Me.RecentClearBTN.TabIndex = 1
-        Me.RecentClearBTN.TabStop = False
-        Me.RecentClearBTN.Text = "&Back"
-        Me.RecentClearBTN.UseVisualStyleBackColor = True
+        Me.BackBTN.Location = New System.Drawing.Point(143, 3)
+        Me.BackBTN.Name = "BackBTN"
+        Me.BackBTN.Size = New System.Drawing.Size(65, 25)
+        Me.BackBTN.TabIndex = 1
+        Me.BackBTN.TabStop = False
+        Me.BackBTN.Text = "&Back"
+        Me.BackBTN.UseVisualStyleBackColor = True
         '
         'selectBTN
         '
@@ -204,7 +204,7 @@ Partial Class ExploreSendForm
     Friend WithEvents PathBox As System.Windows.Forms.TextBox
     Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents recentFolderSelect As System.Windows.Forms.Button
-    Friend WithEvents RecentClearBTN As System.Windows.Forms.Button
+    Friend WithEvents BackBTN As System.Windows.Forms.Button
     Friend WithEvents selectBTN As System.Windows.Forms.Button
-    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents RecentClearBTN As System.Windows.Forms.Button
 End Class

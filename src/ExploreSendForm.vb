@@ -7,9 +7,9 @@ Public Class ExploreSendForm
     Public deviceSerial As String
     Private shellFilesBox As New ListBox
     Dim ActualFolder As String
-    Dim fileStream As System.IO.StreamReader
-    Dim fileWrite As System.IO.StreamWriter
-    Dim fileInfo As New Process
+    Dim StreamOutput As System.IO.StreamReader
+    Dim StreamInput As System.IO.StreamWriter
+    Dim cmdp As New Process
     Dim isAndroid42 As Boolean
 
 
@@ -55,40 +55,39 @@ Public Class ExploreSendForm
 
         Dim AttemptRead As Boolean = False
         isAndroid42 = False
-        fileInfo.StartInfo.CreateNoWindow = True
-        fileInfo.StartInfo.FileName = System.Environment.GetEnvironmentVariable("Windir") & "\System32\cmd.exe"
-        fileInfo.StartInfo.WorkingDirectory = My.Settings.adbPath
-        fileInfo.StartInfo.RedirectStandardInput = True
-        fileInfo.StartInfo.RedirectStandardOutput = True
-        fileInfo.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
-        fileInfo.StartInfo.UseShellExecute = False
-        fileInfo.Close()
-        fileInfo.Start()
-        fileStream = fileInfo.StandardOutput
-        fileWrite = fileInfo.StandardInput
+        cmdp.StartInfo.CreateNoWindow = True
+        cmdp.StartInfo.FileName = System.Environment.GetEnvironmentVariable("Windir") & "\System32\cmd.exe"
+        cmdp.StartInfo.WorkingDirectory = My.Settings.adbPath
+        cmdp.StartInfo.RedirectStandardInput = True
+        cmdp.StartInfo.RedirectStandardOutput = True
+        cmdp.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
+        cmdp.StartInfo.UseShellExecute = False
+        cmdp.Close()
+        cmdp.Start()
+        StreamOutput = cmdp.StandardOutput
+        StreamInput = cmdp.StandardInput
 
         While AttemptRead = False
 
             ' Close releases the previous cmd so the same Process object can start a fresh one
             ' with the same StartInfo. Each listing needs its own cmd because "exit" ends it. The
             ' first one, started above and not used, ends when its input closes.
-            fileWrite.Close()
-            fileInfo.Close()
-            fileInfo.Start()
-            fileStream = fileInfo.StandardOutput
-            fileWrite = fileInfo.StandardInput
+            StreamInput.Close()
+            cmdp.Close()
+            cmdp.Start()
+            StreamOutput = cmdp.StandardOutput
+            StreamInput = cmdp.StandardInput
 
             FolderList.Items.Clear()
             shellFilesBox.Items.Clear()
 
             Dim command As String = "adb -s " & deviceSerial & " shell ls -p1"
-            fileWrite.WriteLine(command)
-            fileWrite.WriteLine("exit")
-            Dim allFilesAndFolders As New List(Of String)
+            StreamInput.WriteLine(command)
+            StreamInput.WriteLine("exit")
             ' Stdout is read to its end before WaitForExit, so a full output pipe cannot block the
             ' child. The trailing "exit" is what ends the stream.
-            While Not fileStream.EndOfStream
-                Dim folderName As String = fileStream.ReadLine
+            While Not StreamOutput.EndOfStream
+                Dim folderName As String = StreamOutput.ReadLine
                 ' This error means ls lacks -p. The listing is retried with -F, where lines look
                 ' like "d name", "ld name" or "- file".
                 If folderName.StartsWith("ls: Unknown option ") Then
@@ -100,25 +99,24 @@ Public Class ExploreSendForm
                     shellFilesBox.Items.Add(Mid(folderName, 1, folderName.Length - 4))
                 End If
             End While
-            fileInfo.WaitForExit()
+            cmdp.WaitForExit()
 
 CheckAndroid42:
             If isAndroid42 = True Then
 
-                fileInfo.Close()
-                fileInfo.Start()
-                fileStream = fileInfo.StandardOutput
-                fileWrite = fileInfo.StandardInput
+                cmdp.Close()
+                cmdp.Start()
+                StreamOutput = cmdp.StandardOutput
+                StreamInput = cmdp.StandardInput
 
                 FolderList.Items.Clear()
                 shellFilesBox.Items.Clear()
 
                 Dim command2 As String = "adb -s " & deviceSerial & " shell ls -F"
-                fileWrite.WriteLine(command2)
-                fileWrite.WriteLine("exit")
-                allFilesAndFolders.Clear()
-                Do While Not fileStream.EndOfStream
-                    Dim folderName As String = fileStream.ReadLine
+                StreamInput.WriteLine(command2)
+                StreamInput.WriteLine("exit")
+                Do While Not StreamOutput.EndOfStream
+                    Dim folderName As String = StreamOutput.ReadLine
                     If folderName.StartsWith("ls: Unknown option ") Then
                         isAndroid42 = False
                         Continue While
@@ -134,7 +132,7 @@ CheckAndroid42:
                         shellFilesBox.Items.Add(Mid(Mid(folderName, 1, folderName.Length - 4), 3))
                     End If
                 Loop
-                fileInfo.WaitForExit()
+                cmdp.WaitForExit()
 
             End If
             Exit While
@@ -197,7 +195,7 @@ CheckAndroid42:
 
     End Sub
 
-    Private Sub RecentClearBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RecentClearBTN.Click
+    Private Sub BackBTN_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BackBTN.Click
 
         Me.Close()
 
@@ -236,39 +234,38 @@ CheckAndroid42:
         End If
 
 
-        fileInfo.StartInfo.CreateNoWindow = True
-        fileInfo.StartInfo.FileName = System.Environment.GetEnvironmentVariable("Windir") & "\System32\cmd.exe"
-        fileInfo.StartInfo.WorkingDirectory = My.Settings.adbPath
-        fileInfo.StartInfo.RedirectStandardInput = True
-        fileInfo.StartInfo.RedirectStandardOutput = True
-        fileInfo.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
-        fileInfo.StartInfo.UseShellExecute = False
-        fileInfo.Start()
-        fileStream = fileInfo.StandardOutput
-        fileWrite = fileInfo.StandardInput
+        cmdp.StartInfo.CreateNoWindow = True
+        cmdp.StartInfo.FileName = System.Environment.GetEnvironmentVariable("Windir") & "\System32\cmd.exe"
+        cmdp.StartInfo.WorkingDirectory = My.Settings.adbPath
+        cmdp.StartInfo.RedirectStandardInput = True
+        cmdp.StartInfo.RedirectStandardOutput = True
+        cmdp.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
+        cmdp.StartInfo.UseShellExecute = False
+        cmdp.Start()
+        StreamOutput = cmdp.StandardOutput
+        StreamInput = cmdp.StandardInput
 
         ' Closing its input ends the cmd started above, which nothing uses.
         If isAndroid42 Then
-            fileWrite.Close()
-            fileInfo.Close()
-            fileInfo.Start()
-            fileStream = fileInfo.StandardOutput
-            fileWrite = fileInfo.StandardInput
+            StreamInput.Close()
+            cmdp.Close()
+            cmdp.Start()
+            StreamOutput = cmdp.StandardOutput
+            StreamInput = cmdp.StandardInput
             shellFilesBox.Items.Clear()
-            Dim fileHold2 As String = ""
+            Dim command As String = ""
 
             If ActualFolder <> "" Then
                 ' The path is quoted for the device shell first and then for cmd, so spaces and
                 ' quotes in folder names survive both layers.
-                fileHold2 = "adb -s " & deviceSerial & " shell " & QuoteForCommandLine("ls -F " & QuoteForDeviceShell(ActualFolder))
+                command = "adb -s " & deviceSerial & " shell " & QuoteForCommandLine("ls -F " & QuoteForDeviceShell(ActualFolder))
             Else
-                fileHold2 = "adb -s " & deviceSerial & " shell ls -F " & ActualFolder
+                command = "adb -s " & deviceSerial & " shell ls -F " & ActualFolder
             End If
-            fileWrite.WriteLine(fileHold2)
-            fileWrite.WriteLine("exit")
-            Dim allFilesAndFolders As New List(Of String)
-            While Not fileStream.EndOfStream
-                Dim folderName As String = fileStream.ReadLine
+            StreamInput.WriteLine(command)
+            StreamInput.WriteLine("exit")
+            While Not StreamOutput.EndOfStream
+                Dim folderName As String = StreamOutput.ReadLine
                 If folderName.StartsWith("ls: Unknown option ") Then
                     isAndroid42 = False
                     Continue While
@@ -280,27 +277,26 @@ CheckAndroid42:
                     shellFilesBox.Items.Add(Mid(Mid(folderName, 1, folderName.Length - 4), 3))
                 End If
             End While
-            fileInfo.WaitForExit()
+            cmdp.WaitForExit()
 
         Else
-            fileWrite.Close()
-            fileInfo.Close()
-            fileInfo.Start()
-            fileStream = fileInfo.StandardOutput
-            fileWrite = fileInfo.StandardInput
+            StreamInput.Close()
+            cmdp.Close()
+            cmdp.Start()
+            StreamOutput = cmdp.StandardOutput
+            StreamInput = cmdp.StandardInput
             shellFilesBox.Items.Clear()
-            Dim fileHold As String = ""
+            Dim command As String = ""
 
             If ActualFolder <> "" Then
-                fileHold = "adb -s " & deviceSerial & " shell " & QuoteForCommandLine("ls -p1 " & QuoteForDeviceShell(ActualFolder))
+                command = "adb -s " & deviceSerial & " shell " & QuoteForCommandLine("ls -p1 " & QuoteForDeviceShell(ActualFolder))
             Else
-                fileHold = "adb -s " & deviceSerial & " shell ls -p1 " & ActualFolder
+                command = "adb -s " & deviceSerial & " shell ls -p1 " & ActualFolder
             End If
-            fileWrite.WriteLine(fileHold)
-            fileWrite.WriteLine("exit")
-            Dim allFilesAndFolders As New List(Of String)
-            While Not fileStream.EndOfStream
-                Dim folderName As String = fileStream.ReadLine
+            StreamInput.WriteLine(command)
+            StreamInput.WriteLine("exit")
+            While Not StreamOutput.EndOfStream
+                Dim folderName As String = StreamOutput.ReadLine
                 If folderName.StartsWith("ls: Unknown option ") Then
                     ' Later listings switch to the -F format. The rest of this output is skipped.
                     isAndroid42 = True
@@ -311,7 +307,7 @@ CheckAndroid42:
                     shellFilesBox.Items.Add(Mid(folderName, 1, folderName.Length - 4))
                 End If
             End While
-            fileInfo.WaitForExit()
+            cmdp.WaitForExit()
 
         End If
 
@@ -392,7 +388,7 @@ CheckAndroid42:
 
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
+    Private Sub RecentClearBTN_Click(ByVal sender As Object, ByVal e As EventArgs) Handles RecentClearBTN.Click
 
         ' Clears the saved setting immediately, not only on close.
         ListRecentFolders.Items.Clear()

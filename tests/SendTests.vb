@@ -74,7 +74,7 @@ Public Class SendTests
         Dim asked As String = ""
         WhenShown(Of ExploreSendForm)(Sub(explorer)
                                           asked = explorer.Text
-                                          explorer.RecentClearBTN.PerformClick()
+                                          explorer.BackBTN.PerformClick()
                                       End Sub)
         Dim transfer As TransferForm = Send("tune.MP3|Auto", "notes.txt|Auto")
         PumpUntil(Function() My.Forms.SettingForm.Visible)
