@@ -1,14 +1,13 @@
 Imports System.IO
 Imports System.Threading
 Imports System.Xml
-Imports System.Security.Permissions
 ''' <summary>
 ''' Moves queued files one at a time: mainP runs the current adb push or pull while a timer-driven
 ''' worker polls the copied size.
 ''' </summary>
 Public Class TransferForm
     Dim stopUserPush As Boolean
-    Dim slideFileName As String
+    Dim currentFile As String
     Dim choosePath As String
 
     Dim sizeTotal As Integer
@@ -28,7 +27,7 @@ Public Class TransferForm
     ''' </summary>
     Dim ignoredOut As New TextBox
 
-    Private Sub TransferFilesForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TransferForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Docks the form to the bottom-right of the working area, and its designed size becomes
         ' the minimum.
         Me.Left = My.Computer.Screen.WorkingArea.Width - Me.Width
@@ -62,7 +61,7 @@ Public Class TransferForm
             connectStatusLBL.Text = "Connecting..."
         End If
         If My.Settings.autoConnect And My.Settings.deviceIP <> "" Then
-            Dim anyy As Boolean = Connect(My.Settings.deviceIP)
+            Connect(My.Settings.deviceIP)
         End If
         ' Gives a Wi-Fi connect one second before devices are listed. This runs on the UI thread.
         Threading.Thread.Sleep(1000)
@@ -119,7 +118,7 @@ Public Class TransferForm
             End If
         End If
         sizeTotal = 0
-        slideFileName = DGV1.Item(0, 0).Value
+        currentFile = DGV1.Item(0, 0).Value
         choosePath = DGV1.Item(0, 0).ToolTipText
         Dim pathOk As Boolean = True
         ' Each row holds the local file in Value. Its ToolTipText holds either a device folder,
@@ -142,7 +141,7 @@ Public Class TransferForm
                             ' GetExtension keeps the dot, so entries in Extensions.xml must
                             ' include it, and the match ignores case. The folder comes from the
                             ' Path child of the entry's parent.
-                            If y.ChildNodes.Item(f).InnerText.ToLower = IO.Path.GetExtension(slideFileName).ToLower Then
+                            If y.ChildNodes.Item(f).InnerText.ToLower = IO.Path.GetExtension(currentFile).ToLower Then
                                 If Not IsNothing(y.ParentNode("Path").InnerText) Then
                                     choosePath = y.ParentNode("Path").InnerText
                                 End If
@@ -236,7 +235,7 @@ ExtensionFound:
         mainP.StartInfo.UseShellExecute = False
 
         'Create the directory if doesn't exists
-        Dim carr As String = ""
+        Dim folderPath As String = ""
         If choosePath <> "" Then
             If choosePath.Contains("/") Then
                 ' Plain mkdir does not create parents, so each level is made in turn, and levels
@@ -244,8 +243,8 @@ ExtensionFound:
                 ' "sdcard", "Music", "" and creates "/", "/sdcard/" and "/sdcard/Music/". Text
                 ' after the last slash is not treated as a folder.
                 For x = 0 To choosePath.Split("/").Length - 2
-                    carr += choosePath.Split("/")(x) + "/"
-                    StartAdb(mainP, "-s", deviceSerial, "shell", "mkdir " + ShellQuote(carr))
+                    folderPath += choosePath.Split("/")(x) + "/"
+                    StartAdb(mainP, "-s", deviceSerial, "shell", "mkdir " + ShellQuote(folderPath))
                     mainP.WaitForExit()
                 Next
             End If
@@ -254,7 +253,7 @@ ExtensionFound:
         DGV1.Rows.RemoveAt(0)
         ' The bars count KiB, since an Integer holds no more than 2 GiB of bytes. The whole file
         ' rounds up.
-        _fileLenght = My.Computer.FileSystem.GetFileInfo(slideFileName).Length
+        _fileLenght = My.Computer.FileSystem.GetFileInfo(currentFile).Length
         ProgressBar1.Maximum = (_fileLenght + 1023) \ 1024
         ProgressBar1.Minimum = 0
         ProgressBar1.Value = 0
@@ -262,9 +261,9 @@ ExtensionFound:
 
         countPorgressLBL.Text = fileCurrent & "/" & filesCount
 
-        statusLBL.Text = Path.GetFileName(slideFileName) + vbNewLine + "to" + vbNewLine + choosePath
+        statusLBL.Text = Path.GetFileName(currentFile) + vbNewLine + "to" + vbNewLine + choosePath
         ' The target is choosePath plus the file name, so a path must end in "/".
-        StartAdb(mainP, "-s", deviceSerial, "push", slideFileName, choosePath + Path.GetFileName(slideFileName))
+        StartAdb(mainP, "-s", deviceSerial, "push", currentFile, choosePath + Path.GetFileName(currentFile))
         SendTimer.Enabled = True
     End Sub
     Public Sub UpdateStatus(ByVal Value1 As Integer, ByVal Value2 As Integer)
@@ -324,15 +323,15 @@ ExtensionFound:
     End Sub
 
     Private Sub SendWorker_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles SendWorker.DoWork
-        Dim MF_Search_Engine As New Process
-        MF_Search_Engine.StartInfo.CreateNoWindow = True
-        MF_Search_Engine.StartInfo.FileName = AdbExecutable()
-        MF_Search_Engine.StartInfo.WorkingDirectory = My.Settings.adbPath
-        MF_Search_Engine.StartInfo.RedirectStandardInput = True
-        MF_Search_Engine.StartInfo.RedirectStandardError = True
-        MF_Search_Engine.StartInfo.RedirectStandardOutput = True
-        MF_Search_Engine.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
-        MF_Search_Engine.StartInfo.UseShellExecute = False
+        Dim pollProcess As New Process
+        pollProcess.StartInfo.CreateNoWindow = True
+        pollProcess.StartInfo.FileName = AdbExecutable()
+        pollProcess.StartInfo.WorkingDirectory = My.Settings.adbPath
+        pollProcess.StartInfo.RedirectStandardInput = True
+        pollProcess.StartInfo.RedirectStandardError = True
+        pollProcess.StartInfo.RedirectStandardOutput = True
+        pollProcess.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
+        pollProcess.StartInfo.UseShellExecute = False
         If stopUserPush Then
             SendTimer.Enabled = False
             ' Tag starts as Nothing, which VB's = treats as equal to "", so this holds until
@@ -340,17 +339,17 @@ ExtensionFound:
             If cancelBTN.Tag = "" Then
                 ' A skip removes the partial copy from the device and records the name. No
                 ' progress is read for that file.
-                Me.skipBTN.Tag = slideFileName
+                Me.skipBTN.Tag = currentFile
                 'delete the file
-                StartAdb(MF_Search_Engine, "-s", deviceSerial, "shell", "rm -r " + ShellQuote(choosePath + Path.GetFileName(slideFileName)))
-                MF_Search_Engine.StandardOutput.ReadToEnd()
-                MF_Search_Engine.WaitForExit()
+                StartAdb(pollProcess, "-s", deviceSerial, "shell", "rm -r " + ShellQuote(choosePath + Path.GetFileName(currentFile)))
+                pollProcess.StandardOutput.ReadToEnd()
+                pollProcess.WaitForExit()
                 Exit Sub
             End If
         End If
 
-        StartAdb(MF_Search_Engine, "-s", deviceSerial, "shell", "ls -l -R " + ShellQuote(choosePath + Path.GetFileName(slideFileName)))
-        Dim MF_Searching As StreamReader = MF_Search_Engine.StandardOutput
+        StartAdb(pollProcess, "-s", deviceSerial, "shell", "ls -l -R " + ShellQuote(choosePath + Path.GetFileName(currentFile)))
+        Dim pollOutput As StreamReader = pollProcess.StandardOutput
 
         'Capture operation result
         Dim strResult As String = ""
@@ -361,8 +360,8 @@ ExtensionFound:
         ' 1-based, so Mid(s, 10) starts at the space before that digit, LTrim drops the space, and
         ' Mid up to InStr of the next space leaves "1048576 ". A size only counts when a space
         ' follows it.
-        While Not MF_Searching.EndOfStream
-            strResult = MF_Searching.ReadLine
+        While Not pollOutput.EndOfStream
+            strResult = pollOutput.ReadLine
 
             If strResult.Contains("sdcard_rw") Then
                 strResult = Mid(strResult, InStr(strResult, "sdcard_rw"))
@@ -381,7 +380,7 @@ ExtensionFound:
                 End If
             End If
         End While
-        MF_Search_Engine.WaitForExit()
+        pollProcess.WaitForExit()
 
         ' Zero readings are counted over the whole file, not in a row, since errCount only resets
         ' when the next file starts. The sixth one marks the file as skipped and stops it, which
@@ -389,7 +388,7 @@ ExtensionFound:
         If size = 0 Then
             If errCount = 5 Then
                 stopUserPush = True
-                Me.skipBTN.Tag = slideFileName
+                Me.skipBTN.Tag = currentFile
                 Exit Sub
             End If
             errCount += 1
@@ -486,7 +485,7 @@ ExtensionFound:
         ExploreSendForm.Close()
         Me.Tag = ""
         ExploreSendForm.senderForm = Me
-        ExploreSendForm.Text = IO.Path.GetFileName(slideFileName)
+        ExploreSendForm.Text = IO.Path.GetFileName(currentFile)
         ExploreSendForm.deviceSerial = deviceSerial
         ExploreSendForm.ShowDialog()
         If Tag <> "" Then
@@ -538,7 +537,7 @@ ExtensionFound:
             connectStatusLBL.Text = "Connecting..."
         End If
         If My.Settings.autoConnect And My.Settings.deviceIP <> "" Then
-            Dim anyy As Boolean = Connect(My.Settings.deviceIP)
+            Connect(My.Settings.deviceIP)
         End If
         Threading.Thread.Sleep(1000)
         dev = ConnectionCheck()
@@ -591,9 +590,8 @@ ExtensionFound:
             End If
         End If
         sizeTotal = 0
-        slideFileName = DGV1.Item(0, 0).Value
+        currentFile = DGV1.Item(0, 0).Value
         choosePath = DGV1.Item(0, 0).ToolTipText
-        Dim pathOk As Boolean = True
 
         mainP.StartInfo.CreateNoWindow = True
         mainP.StartInfo.FileName = AdbExecutable()
@@ -604,9 +602,9 @@ ExtensionFound:
         mainP.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
         mainP.StartInfo.UseShellExecute = False
         DGV1.Rows.RemoveAt(0)
-        ' Here slideFileName is the device path and choosePath the full local file path. The row
+        ' Here currentFile is the device path and choosePath the full local file path. The row
         ' is removed before its size is read.
-        StartAdb(mainP, "-s", deviceSerial, "shell", "ls -l -R " + ShellQuote(slideFileName))
+        StartAdb(mainP, "-s", deviceSerial, "shell", "ls -l -R " + ShellQuote(currentFile))
 
         Dim outputV As StreamReader = mainP.StandardOutput
 
@@ -645,7 +643,7 @@ ExtensionFound:
 
         countPorgressLBL.Text = fileCurrent & "/" & filesCount
 
-        statusLBL.Text = Path.GetFileName(slideFileName) + vbNewLine + "to" + vbNewLine + IO.Path.GetDirectoryName(choosePath)
+        statusLBL.Text = Path.GetFileName(currentFile) + vbNewLine + "to" + vbNewLine + IO.Path.GetDirectoryName(choosePath)
 
         If Not My.Computer.FileSystem.DirectoryExists(IO.Path.GetDirectoryName(choosePath)) Then
             Try
@@ -655,35 +653,35 @@ ExtensionFound:
             End Try
         End If
 
-        StartAdb(mainP, "-s", deviceSerial, "pull", slideFileName, choosePath)
+        StartAdb(mainP, "-s", deviceSerial, "pull", currentFile, choosePath)
         ReceiveTimer.Enabled = True
     End Sub
 
 
     Private Sub ReceiveWorker_DoWork(sender As System.Object, e As System.ComponentModel.DoWorkEventArgs) Handles ReceiveWorker.DoWork
-        Dim MF_Search_Engine As New Process
-        MF_Search_Engine.StartInfo.CreateNoWindow = True
-        MF_Search_Engine.StartInfo.FileName = Environ("Windir") + "\System32\cmd.exe"
-        MF_Search_Engine.StartInfo.WorkingDirectory = My.Settings.adbPath
-        MF_Search_Engine.StartInfo.RedirectStandardInput = True
-        MF_Search_Engine.StartInfo.RedirectStandardError = True
-        MF_Search_Engine.StartInfo.RedirectStandardOutput = True
-        MF_Search_Engine.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
-        MF_Search_Engine.StartInfo.UseShellExecute = False
-        MF_Search_Engine.Close()
-        MF_Search_Engine.Start()
+        Dim pollProcess As New Process
+        pollProcess.StartInfo.CreateNoWindow = True
+        pollProcess.StartInfo.FileName = Environ("Windir") + "\System32\cmd.exe"
+        pollProcess.StartInfo.WorkingDirectory = My.Settings.adbPath
+        pollProcess.StartInfo.RedirectStandardInput = True
+        pollProcess.StartInfo.RedirectStandardError = True
+        pollProcess.StartInfo.RedirectStandardOutput = True
+        pollProcess.StartInfo.StandardOutputEncoding = System.Text.Encoding.UTF8
+        pollProcess.StartInfo.UseShellExecute = False
+        pollProcess.Close()
+        pollProcess.Start()
 
         'Setup reader and writer
-        Dim MF_Searching As StreamReader = MF_Search_Engine.StandardOutput
-        Dim SearchInput As StreamWriter = MF_Search_Engine.StandardInput
+        Dim pollOutput As StreamReader = pollProcess.StandardOutput
+        Dim pollInput As StreamWriter = pollProcess.StandardInput
         ' Nothing uses this shell: closing its input and output ends it.
-        SearchInput.Close()
-        MF_Searching.Close()
+        pollInput.Close()
+        pollOutput.Close()
 
         If stopUserPush Then
             ReceiveTimer.Enabled = False
             If cancelBTN.Tag = "" Then
-                Me.skipBTN.Tag = slideFileName
+                Me.skipBTN.Tag = currentFile
 
                 Try
                     ' Deleting the partial local copy may fail, and the skip goes on regardless.
@@ -705,7 +703,7 @@ ExtensionFound:
         If size = 0 Then
             If errCount = 5 Then
                 stopUserPush = True
-                Me.skipBTN.Tag = slideFileName
+                Me.skipBTN.Tag = currentFile
                 Exit Sub
             End If
             errCount += 1
